@@ -40,6 +40,7 @@ Public Class Form1
 
         TMP = lblAppName.Text & ".exe"
         lblExe2RunAfter.Text = TMP.Trim
+        lblProcessesRunning.Text = ProcessesRunning(lblAppName.Text)
         TMP = ""
     End Sub
 
