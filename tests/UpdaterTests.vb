@@ -44,8 +44,7 @@ Public Class UpdaterTests
         File.WriteAllText(Path.Combine(StartFolder, "Debug.DBG"), "")
         Dim updater As Process = StartUpdater("Sales")
 
-        Dim debugValues As String() = {"DebugMode", "___Sales.EXE", "-s2 -d""" & App & """", "Sales.exe", "1"}
-        Assert.True(WaitFor(Function() Not debugValues.Except(VisibleWindowNames()).Any()), "debug values not shown")
+        Assert.True(WaitFor(Function() Not DebugValues("1").Except(VisibleWindowNames()).Any()), "debug values not shown")
         Assert.True(updater.WaitForExit(60000), "did not end")
         Assert.True(oldSales.HasExited)
         Assert.Equal("new data", File.ReadAllText(Path.Combine(App, "data.txt")))
@@ -60,9 +59,9 @@ Public Class UpdaterTests
         Dim updater As Process = StartUpdater("Sales")
 
         Assert.True(WaitFor(Function() VisibleWindowNames().Contains("OK")), "no error message")
-        Dim debugValues As String() = {"DebugMode", "___Sales.EXE", "-s2 -d""" & App & """", "Sales.exe", "0"}
-        Assert.Contains("Sales", VisibleWindowNames())
-        Assert.Empty(debugValues.Intersect(VisibleWindowNames()))
+        Dim shown As String() = VisibleWindowNames()
+        Assert.Contains("Sales", shown)
+        Assert.Empty(DebugValues("0").Intersect(shown))
         Answer()
         Assert.True(updater.WaitForExit(30000), "did not end once answered")
         Assert.True(StartsInTheApplicationFolder(), "Sales.exe was not started")
@@ -111,6 +110,11 @@ Public Class UpdaterTests
             tool.WaitForExit()
             Return output
         End Using
+    End Function
+
+    ' What the debug view shows for "Sales", given how many Sales processes were running.
+    Private Function DebugValues(processesRunning As String) As String()
+        Return {"DebugMode", "___Sales.EXE", "-s2 -d""" & App & """", "Sales.exe", processesRunning}
     End Function
 
     Private Function StartsInTheApplicationFolder() As Boolean
