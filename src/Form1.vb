@@ -88,7 +88,11 @@ Public Class Form1
         'KILL any process with the name of PROJECT
         For Each PP In System.Diagnostics.Process.GetProcesses()
             If PP.ProcessName = lblAppName.Text Then
-                PP.Kill()
+                Try
+                    ' One that has already exited, or that this user may not end, is passed by.
+                    PP.Kill()
+                Catch ex As Exception
+                End Try
             End If
         Next
 

@@ -67,6 +67,23 @@ Public Class UpdaterTests
         Assert.True(StartsInTheApplicationFolder(), "Sales.exe was not started")
     End Sub
 
+    <Fact>
+    Public Sub UpdatesWhenASalesProcessCannotBeEnded()
+        ' Another user's Sales, started by its name from another folder, which the user nobody may not end.
+        Dim otherFolder As String = Path.Combine(App, "other")
+        Directory.CreateDirectory(otherFolder)
+        File.Copy("/bin/sleep", Path.Combine(otherFolder, "Sales.exe"))
+        Running.Add(Process.Start("sh", "-c ""PATH=" & otherFolder & ":$PATH exec Sales.exe 300"""))
+        StageApplication(App)
+        StagePackage()
+        Dim updater As Process = StartUpdater("Sales", "nobody")
+
+        Assert.True(updater.WaitForExit(60000), "did not end")
+        Assert.Equal("new data", File.ReadAllText(Path.Combine(App, "data.txt")))
+        Assert.False(File.Exists(Package))
+        Assert.True(StartsInTheApplicationFolder(), "Sales.exe was not started")
+    End Sub
+
     ' The application stand-in, executable as Mono needs to find it by its bare name.
     Private Shared Sub StageApplication(folder As String)
         Dim target As String = Path.Combine(folder, "Sales.exe")
@@ -86,8 +103,16 @@ Public Class UpdaterTests
         File.Delete(zip)
     End Sub
 
-    Private Function StartUpdater(arguments As String) As Process
+    Private Function StartUpdater(arguments As String, Optional user As String = Nothing) As Process
         Dim info As New ProcessStartInfo("mono", "AppUpdater.exe " & arguments) With {.WorkingDirectory = StartFolder}
+        If user IsNot Nothing Then
+            ' Another user owns the application folder and reaches the display by a copy of its cookie there.
+            info.FileName = "runuser"
+            info.Arguments = "-u " & user & " -- mono " & info.Arguments
+            info.Environment("XAUTHORITY") = Path.Combine(App, "Xauthority")
+            File.Copy(Environment.GetEnvironmentVariable("XAUTHORITY"), info.Environment("XAUTHORITY"))
+            Run("chown", "-R " & user & " " & App)
+        End If
         info.Environment("MONO_IOMAP") = "all"
         Dim updater As Process = Process.Start(info)
         Running.Add(updater)
