@@ -87,13 +87,13 @@ Public Class Form1
 
         'KILL any process with the name of PROJECT
         For Each PP In System.Diagnostics.Process.GetProcesses()
-            If PP.ProcessName = lblAppName.Text Then
-                Try
-                    ' One that has already exited, or that this user may not end, is passed by.
+            Try
+                ' One that has exited since the list was taken, or that this user may not end, is passed by.
+                If PP.ProcessName = lblAppName.Text Then
                     PP.Kill()
-                Catch ex As Exception
-                End Try
-            End If
+                End If
+            Catch ex As Exception
+            End Try
         Next
 
         'RUN UPDATE PROGRAM

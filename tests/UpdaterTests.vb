@@ -68,7 +68,11 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub UpdatesWhenASalesProcessCannotBeEnded()
+    Public Sub UpdatesWhenProcessesEndOrCannotBeEnded()
+        ' Short-lived processes, some of which end while the updater goes through the list.
+        For churn As Integer = 1 To 4
+            Running.Add(Process.Start("sh", "-c ""while :; do sleep 0.005; done"""))
+        Next
         ' Another user's Sales, started by its name from another folder, which the user nobody may not end.
         Dim otherFolder As String = Path.Combine(App, "other")
         Directory.CreateDirectory(otherFolder)
